@@ -18,7 +18,7 @@ Partial Public Class bluetooth
         InitializeComponent()
 
         ' Print.txt and Uniserver.dll are looked up next to the executable.
-        StartupPath = System.IO.Path.GetDirectoryName([Assembly].GetExecutingAssembly().GetName().CodeBase)
+        StartupPath = System.IO.Path.GetDirectoryName(New Uri([Assembly].GetExecutingAssembly().GetName().CodeBase).LocalPath)
         PrintFile = System.IO.Path.Combine(StartupPath, "Print.txt")
         If Not File.Exists(PrintFile) Then
             MessageBox.Show("Print.txt檔不存在", "BluetoothPrintTest", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
@@ -155,7 +155,7 @@ Partial Public Class bluetooth
                 Dim page As String = szListTitleFormat.Replace("{txtCount}", "箱數：" & i.ToString.Trim & "/" + txtCount.Text.Trim)
                 ' Each template line is sent on its own with CRLF appended. Splitting on CR and LF
                 ' separately leaves empty pieces between them, which the check below skips.
-                list = page.Split(New Char() {vbCr + vbLf.ToCharArray()})
+                list = page.Split(vbCrLf.ToCharArray())
 
                 For j As Integer = 0 To list.Length - 1
                     If list(j) Is Nothing OrElse list(j).Trim = String.Empty Then
