@@ -75,6 +75,11 @@ Public Module Ui
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, New Object() {New KeyEventArgs(key)})
     End Sub
 
+    ''' <summary>A tap on the control, through its Click event.</summary>
+    Public Sub Tap(ByVal ctl As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, New Object() {EventArgs.Empty})
+    End Sub
+
     Private Sub Watch(ByVal state As Object)
         Dim forms As Form()
         Try
