@@ -1,0 +1,118 @@
+Imports System.Reflection
+
+''' <summary>Label printing (bluetooth, from KMJ702) and the Bluetooth transfer screen (xxbluetooth).</summary>
+Public Class BluetoothTests
+    Private ReadOnly catalog As String = Erp.Seeded()
+    Private ReadOnly printers As String = Path.Combine(Path.GetTempPath(), "drabezo-printers-" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("DRABEZO_RADIO", Path.Combine(Path.GetTempPath(), "drabezo-radio-tests"))
+        Environment.SetEnvironmentVariable("DRABEZO_PRINTER_DIR", printers)
+        Directory.CreateDirectory(printers)
+        Radio("1")
+        Device.Fresh()
+        Device.Settings(Erp.Host, catalog, mac:="001609964A4A")
+        Device.Download("P202612160101", "P202612160201")
+        Ui.Reset()
+    End Sub
+
+    Private Shared Sub Radio(ByVal mode As String)
+        File.WriteAllText(Environment.GetEnvironmentVariable("DRABEZO_RADIO"), mode)
+    End Sub
+
+    ''' <summary>KMJ702's 列印標籤 for a chosen pick list; the label screen is handed to print.</summary>
+    Private Shared Sub OnLabelScreen(ByVal print As Action(Of bluetooth))
+        Ui.OnDialog = Sub(f As Form)
+                          print(CType(f, bluetooth))
+                          f.Close()
+                      End Sub
+        Ui.Run(Sub()
+                   Dim form As New KMJ702
+                   form.Show()
+                   form.J53_01.Text = "P202612160101"
+                   Ui.Press(form.J53_01, Keys.Enter)
+                   form.btnPrint.PerformClick()
+                   form.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Printing_sends_each_box_label_and_adds_the_boxes_to_the_server()
+        OnLabelScreen(Sub(label As bluetooth)
+                          Assert.Equal("001609964A4A", label.address.Text)
+                          Assert.Equal("P2026121601", label.J53_01A.Text)
+                          Assert.Equal("on", label.blueState.Text)
+                          label.txtCount.Text = "2"
+                          label.txtDelay.Text = "0"
+                          label.Button1.PerformClick()
+                      End Sub)
+        Assert.Equal(New String() {"bluetooth"}, Ui.Texts())
+        Dim label1 As String = String.Join(vbCrLf, "揀貨單號：P2026121601", "C001　", "中壢門市", "02-2345-6789　", "出貨倉：主倉", "點貨人員：Amy", "箱數：1/2") & vbCrLf
+        Assert.Equal(label1 & label1.Replace("1/2", "2/2"), File.ReadAllText(Path.Combine(printers, "001609964A4A"), Text.Encoding.Default))
+        Assert.Equal("2", Erp.Scalar(catalog, "select J23_51 from J23 where J23_01='P202612160101'"))
+        Assert.Equal("3", Erp.Scalar(catalog, "select J23_51 from J23 where J23_01='P202612160201'"))
+    End Sub
+
+    <Fact>
+    Public Sub Printing_refuses_bad_input_a_radio_that_is_off_and_an_unreachable_printer()
+        OnLabelScreen(Sub(label As bluetooth)
+                          For Each input As String() In {New String() {"", "1"}, New String() {"00:16:09:96:51:4A", "1"}, New String() {"001609964A4A", ""}, New String() {"001609964A4A", "0"}}
+                              label.address.Text = input(0)
+                              label.txtCount.Text = input(1)
+                              label.Button1.PerformClick()
+                          Next
+                          label.txtCount.Text = "1"
+                          label.blueState.Text = "off"
+                          label.Button1.PerformClick()
+                          label.blueState.Text = "on"
+                          Environment.SetEnvironmentVariable("DRABEZO_PRINTER_DIR", "/nonexistent")
+                          label.Button1.PerformClick()
+                          Assert.True(label.Button1.Enabled)
+                      End Sub)
+        Assert.Equal(New String() {"bluetooth", "請輸入MAC Address", "格式錯誤", "請輸入列印張數", "列印張數不可為零", "請先開啟藍芽!!", "Bluetooth open fial"}, Ui.Texts())
+        Assert.Equal("0", Erp.Scalar(catalog, "select J23_51 from J23 where J23_01='P202612160101'"))
+    End Sub
+
+    <Fact>
+    Public Sub The_radio_button_turns_the_radio_off_and_on_and_follows_its_state()
+        Radio("0")
+        Dim label As bluetooth = Nothing
+        Ui.Run(Sub()
+                   label = New bluetooth
+                   label.Show()
+                   Assert.Equal("off", label.blueState.Text)
+                   label.btnBlue.PerformClick()
+               End Sub)
+        Ui.WaitFor(Function() label.blueState.Text = "on", "the radio on")
+        Assert.Equal("1", File.ReadAllText(Environment.GetEnvironmentVariable("DRABEZO_RADIO")).Trim)
+        Assert.Equal("關閉", label.btnBlue.Text)
+        Ui.Run(Sub() label.btnBlue.PerformClick())
+        Ui.WaitFor(Function() label.blueState.Text = "off", "the radio off")
+        Assert.Equal("開啟", label.btnBlue.Text)
+        Ui.Run(Sub() label.Close())
+    End Sub
+
+    <Fact>
+    Public Sub Transfer_carries_the_text_to_the_listening_side_which_listens_again()
+        Radio("0")
+        Dim form As xxbluetooth = Nothing
+        Ui.Run(Sub()
+                   form = New xxbluetooth
+                   form.Show()
+                   form.Button1.PerformClick()
+               End Sub)
+        Ui.WaitFor(Function() form.Button1.Text = "關", "the radio on")
+        Ui.Run(Sub()
+                   form.ButtonServerListen.PerformClick()
+                   form.sendStr.Text = "第一箱 OK"
+                   form.Button2.PerformClick()
+               End Sub)
+        Ui.WaitFor(Function() Ui.Texts().Contains("第一箱 OK" & vbCr) AndAlso Ui.Texts().Contains("Send end!"), "both sides")
+        Assert.Equal("Connected", form.labelState.Text)
+        Assert.Equal(New Object() {"Send Start!!", "Get Stream", "Connect Successful!!", "Data Sending...", "Data Sended"}, form.info.Items.Cast(Of Object).ToArray())
+        ' When the sending side closes, the service starts listening again.
+        CType(GetType(xxbluetooth).GetField("m_cli", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), InTheHand.Net.Sockets.BluetoothClient).Close()
+        Ui.WaitFor(Function() form.labelState.Text = "Listening...", "the service listening again")
+        Ui.Run(Sub() form.Close())
+    End Sub
+End Class
