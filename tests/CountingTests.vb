@@ -21,10 +21,6 @@ Public Class CountingTests
         Ui.Press(form.J54_52, Keys.Enter)
     End Sub
 
-    Private Shared Function Lines(ByVal item As String) As String
-        Return Device.Local("select group_concat(J54_52, ',') from (select J54_52 from J54 where J54_01='P202612160101' and J54_05='" & item & "' order by J54_50)")
-    End Function
-
     <Fact>
     Public Sub Counting_spreads_the_count_over_the_lines_and_marks_the_grid()
         Ui.Run(Sub()
@@ -58,7 +54,7 @@ Public Class CountingTests
                End Sub)
         Assert.Equal(New String() {"注意：點貨數已更新，[點貨數]與[訂貨數]不同!! "}, Ui.Texts())
         ' J54_51 of 5 and 3: the last line takes the excess.
-        Assert.Equal("5,5", Lines("I001"))
+        Assert.Equal("5,5", Device.Counted("J54_01='P202612160101' and J54_05='I001'"))
         Assert.Equal("N", Device.Local("select min(J54_08) from J54 where J54_05='I001' and J54_01='P202612160101'"))
         Assert.Equal("U0001", Device.Local("select J53_08 from J53 where J53_01='P202612160101'"))
         Assert.Equal(Now.ToString("yyyy/MM/dd"), Device.Local("select convert(nvarchar,J53_09,111) from J53 where J53_01='P202612160101'"))
@@ -73,11 +69,11 @@ Public Class CountingTests
                    form.Show()
                    Choose(form, "P202612160101")
                    Count(form, "4710001", "3")
-                   Assert.Equal("3,0", Lines("I001"))
+                   Assert.Equal("3,0", Device.Counted("J54_01='P202612160101' and J54_05='I001'"))
                    Count(form, "4710001", "4")
-                   Assert.Equal("4,0", Lines("I001"))
+                   Assert.Equal("4,0", Device.Counted("J54_01='P202612160101' and J54_05='I001'"))
                    Count(form, "4710001", "4")
-                   Assert.Equal("5,3", Lines("I001"))
+                   Assert.Equal("5,3", Device.Counted("J54_01='P202612160101' and J54_05='I001'"))
                    Assert.Equal("", CType(form.Grid1.DataSource, DataTable).Rows(form.Grid1.CurrentRowIndex)("state"))
                    form.Close()
                End Sub)
@@ -96,12 +92,12 @@ Public Class CountingTests
                    Count(form, "4710002", "-1")
                    Count(form, "4710002", "100000000")
                    Count(form, "4710002", "abc")
-                   Assert.Equal("0", Lines("I002"))
+                   Assert.Equal("0", Device.Counted("J54_01='P202612160101' and J54_05='I002'"))
                    Count(form, "4710002", "6")
                    form.Close()
                End Sub)
         Assert.Equal(New String() {"未達RF安全點貨量，請重新輸入!", "點貨數量異常!!", "點貨數量異常!!", "點貨數量異常!!", "注意：點貨數已更新，[點貨數]與[訂貨數]不同!! "}, Ui.Texts())
-        Assert.Equal("6", Lines("I002"))
+        Assert.Equal("6", Device.Counted("J54_01='P202612160101' and J54_05='I002'"))
     End Sub
 
     <Fact>

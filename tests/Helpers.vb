@@ -156,6 +156,11 @@ Public Module Device
                End Sub)
     End Sub
 
+    ''' <summary>The counts (J54_52) of the lines that match, in J54_50 order, joined by commas.</summary>
+    Public Function Counted(ByVal where As String) As String
+        Return Local("select group_concat(J54_52, ',') from (select J54_52 from J54 where " & where & " order by J54_50)")
+    End Function
+
     Public Function Local(ByVal sql As String) As String
         Return DataModule.String_ReturnCe(sql)
     End Function

@@ -9,10 +9,6 @@ Public Class ResultsTests
         Ui.Reset()
     End Sub
 
-    Private Shared Function Lines(ByVal number As String) As String
-        Return Device.Local("select group_concat(J54_52, ',') from (select J54_52 from J54 where J54_01='" & number & "' order by J54_50)")
-    End Function
-
     <Fact>
     Public Sub KMJ703_lists_the_pick_lists_and_corrects_a_count_over_the_lines()
         Ui.Run(Sub()
@@ -30,13 +26,13 @@ Public Class ResultsTests
 
                    form.J54_52.Text = "7"
                    Ui.Press(form.J54_52, Keys.Enter)
-                   Assert.Equal("5,2,0", Lines("P202612160101"))
+                   Assert.Equal("5,2,0", Device.Counted("J54_01='P202612160101'"))
                    form.J54_52.Text = "10"
                    form.MenuItem2.PerformClick()
-                   Assert.Equal("5,5,0", Lines("P202612160101"))
+                   Assert.Equal("5,5,0", Device.Counted("J54_01='P202612160101'"))
                    form.J54_52.Text = "8"
                    Ui.Press(form.J54_52, Keys.Enter)
-                   Assert.Equal("5,3,0", Lines("P202612160101"))
+                   Assert.Equal("5,3,0", Device.Counted("J54_01='P202612160101'"))
                    ' The item counted as ordered is no longer marked, so the other one comes first.
                    items = CType(form.Grid2.DataSource, DataTable)
                    Assert.Equal("I002", items.Rows(0)("J54_05"))
