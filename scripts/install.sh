@@ -4,7 +4,7 @@
 # "\Program Files\drabeZo" and "\program files\drabezo", so the second is a link to the first.
 set -euo pipefail
 sudo=$([ "$(id -u)" = 0 ] || echo sudo)
-packages="mono-complete xvfb xauth libgdiplus sqlite3 gcc fonts-wqy-microhei"
+packages="mono-complete xvfb xserver-xephyr xauth libgdiplus sqlite3 gcc fonts-wqy-microhei"
 if ! dpkg -s $packages >/dev/null 2>&1; then
     $sudo apt-get update
     DEBIAN_FRONTEND=noninteractive $sudo apt-get install -y $packages

@@ -109,7 +109,10 @@ Public Class BluetoothTests
                End Sub)
         Ui.WaitFor(Function() Ui.Texts().Contains("第一箱 OK" & vbCr) AndAlso Ui.Texts().Contains("Send end!"), "both sides")
         Assert.Equal("Connected", form.labelState.Text)
-        Assert.Equal(New Object() {"Send Start!!", "Get Stream", "Connect Successful!!", "Data Sending...", "Data Sended"}, form.info.Items.Cast(Of Object).ToArray())
+        ' The two sides' callbacks race, so the listening side's line may come at any place.
+        Dim items As Object() = form.info.Items.Cast(Of Object).ToArray()
+        Assert.Contains("Get Stream", items)
+        Assert.Equal(New Object() {"Send Start!!", "Connect Successful!!", "Data Sending...", "Data Sended"}, items.Where(Function(item) item <> "Get Stream").ToArray())
         ' When the sending side closes, the service starts listening again.
         CType(GetType(xxbluetooth).GetField("m_cli", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), InTheHand.Net.Sockets.BluetoothClient).Close()
         Ui.WaitFor(Function() form.labelState.Text = "Listening...", "the service listening again")
