@@ -24,7 +24,7 @@ Module DataModule
     ''' The same on the ERP server named by J50_01 and J50_02.
     ''' </summary>
     Public Function String_Return(ByVal sql As String) As String
-        Dim cn As New SqlConnection("Data Source=" & String_ReturnCe("select J50_01 from J50 where 1=1 ") & ";Initial Catalog=" & String_ReturnCe("select J50_02 from J50 where 1=1 ") & ";Persist Security Info=True;User ID=sa;Password=<password>")
+        Dim cn As New SqlConnection("Data Source=" & String_ReturnCe("select J50_01 from J50 where 1=1 ") & ";Initial Catalog=" & String_ReturnCe("select J50_02 from J50 where 1=1 ") & ";Persist Security Info=True;" & ConfigurationManager.AppSettings("ServerLogin"))
         Try
             cn.Open()
             Dim result As Object = New SqlCommand(sql, cn).ExecuteScalar()

@@ -68,7 +68,7 @@ Public Class KMJ701
         ' already hold them.
         st1 = String_ReturnCe("select J50_01 from J50 where 1=1 ")
         st2 = String_ReturnCe("select J50_02 from J50 where 1=1 ")
-        conn = New SqlConnection("Data Source=" & st1 & ";Initial Catalog=" & st2 & ";Persist Security Info=True;User ID=sa;Password=<password>")
+        conn = New SqlConnection("Data Source=" & st1 & ";Initial Catalog=" & st2 & ";Persist Security Info=True;" & ConfigurationManager.AppSettings("ServerLogin"))
         drabeZo_log("建立下載連線", 0)
         Try
             conn.Open()
@@ -113,6 +113,7 @@ Public Class KMJ701
                 MsgBox("查無符合的揀貨單號!!")
                 drabeZo_log("查無符合的揀貨單號：" + vst1, 0)
                 drabeZo_log("***揀貨單下載作業結束***", 2)
+                conn.Close()
                 Exit Sub
             End If
 
@@ -126,6 +127,7 @@ Public Class KMJ701
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             drabeZo_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
             drabeZo_log("***揀貨單下載作業結束***", 2)
+            conn.Close()
             System.GC.Collect()
             Exit Sub
         End Try
@@ -287,6 +289,7 @@ Public Class KMJ701
                     MsgBox("下載揀貨單明細失敗!!")
                     drabeZo_log("下載揀貨單明細失敗!!", 0)
                     drabeZo_log("***揀貨單下載作業結束***", 2)
+                    conn.Close()
                     System.GC.Collect()
                     Exit Sub
                 End Try
@@ -315,6 +318,7 @@ Public Class KMJ701
                     MsgBox("回寫下載人員失敗!!")
                     drabeZo_log("回寫下載人員失敗!!", 0)
                     drabeZo_log("***揀貨單下載作業結束***", 2)
+                    conn.Close()
                     System.GC.Collect()
                     Exit Sub
                 End Try

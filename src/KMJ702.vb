@@ -24,6 +24,7 @@ Public Class KMJ702
             ' A True result from ChkTableExists is handled as nothing downloaded: KMJ701 opens and
             ' the grid is not loaded.
             MsgBox("尚未下載揀貨單!!")
+            cn.Close()
             Dim form As New KMJ701
             form.ShowDialog()
             Exit Sub
@@ -34,6 +35,7 @@ Public Class KMJ702
         ' An empty J54 is handled the same way.
         If JDataRows <= 0 Then
             MsgBox("尚未下載揀貨單!!")
+            cn.Close()
             Dim form As New KMJ701
             form.ShowDialog()
             Exit Sub
@@ -97,7 +99,8 @@ Public Class KMJ702
                     Exit Sub
                 End If
             Catch ex As Exception
-
+                cn.Close()
+                MsgBox(ex.Message.ToString)
             End Try
 
         End If
@@ -163,6 +166,8 @@ Public Class KMJ702
                     Exit Sub
                 End If
             Catch ex As Exception
+                cn.Close()
+                MsgBox(ex.Message.ToString)
             End Try
         End If
 
@@ -676,7 +681,7 @@ Public Class KMJ702
         ' J50 supplies the server and database name for the connection.
         Dim strCEconn As String = DataModule.String_ReturnCe("select J50_01 from J50 where 1=1 ")
         Dim sqldatab As String = DataModule.String_ReturnCe("select J50_02 from J50 where 1=1 ")
-        Dim cn As SqlConnection = New SqlConnection("Data Source=" & strCEconn & ";Initial Catalog=" & sqldatab & ";Persist Security Info=True;User ID=sa;Password=YOUR_PASSWORD")
+        Dim cn As SqlConnection = New SqlConnection("Data Source=" & strCEconn & ";Initial Catalog=" & sqldatab & ";Persist Security Info=True;" & ConfigurationManager.AppSettings("ServerLogin"))
         DataModule.drabeZo_log("建立上傳連線", 0)
         Try
             cn.Open()
@@ -706,6 +711,7 @@ Public Class KMJ702
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             DataModule.drabeZo_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
             DataModule.drabeZo_log("***點貨上傳作業結束***", 2)
+            cn.Close()
             Exit Sub
         End Try
         Dim tran As SqlTransaction = cn.BeginTransaction
@@ -738,7 +744,7 @@ Public Class KMJ702
                         da.Fill(ds, "J54")
                         Dim drr2 As DataRow
                         For Each drr2 In ds.Tables("J54").Rows
-                            Dim dSO_Unit_Quantity_To_Stock_Unit As Double
+                            Dim dSO_Unit_Quantity_To_Stock_Unit As Double = 0
                             cms.CommandText = "select I09_56 from I09 where I09_00=@I09_00 and I09_01=@I09_01 and I09_51=@I09_51 "
                             cms.Parameters.Clear()
                             cms.Parameters.Add("@I09_00", SqlDbType.NVarChar).Value = CStr(drr2("J54_00"))
@@ -746,10 +752,8 @@ Public Class KMJ702
                             cms.Parameters.Add("@I09_51", SqlDbType.NVarChar).Value = CStr(drr2("J54_07"))
                             Dim dry2 As SqlDataReader = cms.ExecuteReader
                             If dry2.Read = True Then
-                                ' If I09 has no row, the factor is not reset, because a Dim
-                                ' without initializer inside a loop keeps the earlier iteration's
-                                ' value; it is 0 only before any row has set it. Example: J54_52
-                                ' of 4 with I09_56 of 12 writes 48 to J24_52A.
+                                ' If I09 has no row, the factor stays 0 for this line. Example:
+                                ' J54_52 of 4 with I09_56 of 12 writes 48 to J24_52A.
                                 dSO_Unit_Quantity_To_Stock_Unit = CDec(dry2("I09_56"))
                             End If
                             dry2.Close()

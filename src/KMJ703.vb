@@ -13,6 +13,7 @@ Public Class KMJ703
         ' A True result from ChkTableExists for J54 closes the form.
         If DataModule.ChkTableExists("J54", Cmd) Then
             MsgBox("尚未下載揀貨單!!")
+            Conn.Close()
             Me.Close()
             Exit Sub
         End If
@@ -20,6 +21,7 @@ Public Class KMJ703
         Dim i As Integer = DataModule.String_ReturnCe("select count(*) from J54 where 1=1 ")
         If i <= 0 Then
             MsgBox("尚未下載揀貨單!!")
+            Conn.Close()
             Me.Close()
             Exit Sub
         End If
@@ -73,12 +75,17 @@ Public Class KMJ703
         da.Fill(Ds, "J54")
         Grid2.DataSource = Ds.Tables("J54")
         Conn.Close()
-        ' This reads row 0, so it expects the list to have at least one item line.
-        Grid2.Select(0)
-        ' Grid2 column indexes follow the ts2 column order in CreateGrid, where 4 is the
-        ' zero-width J54_23 and 2 is J54_52. Reordering ts2 changes what these reads return.
-        J54_23.Text = Grid2(Grid2.CurrentRowIndex, 4).ToString.Trim
-        J54_52.Text = Grid2(Grid2.CurrentRowIndex, 2).ToString.Trim
+        ' Row 0 is read only when the list has item lines; otherwise nothing is picked.
+        If Ds.Tables("J54").Rows.Count > 0 Then
+            Grid2.Select(0)
+            ' Grid2 column indexes follow the ts2 column order in CreateGrid, where 4 is the
+            ' zero-width J54_23 and 2 is J54_52. Reordering ts2 changes what these reads return.
+            J54_23.Text = Grid2(Grid2.CurrentRowIndex, 4).ToString.Trim
+            J54_52.Text = Grid2(Grid2.CurrentRowIndex, 2).ToString.Trim
+        Else
+            J54_23.Text = ""
+            J54_52.Text = ""
+        End If
         J54_52.Focus()
         J54_52.SelectAll()
     End Sub
@@ -197,6 +204,13 @@ Public Class KMJ703
     End Sub
     Sub UpdateJ54()
 
+        ' A count that is not a number is refused before anything is written.
+        If Not IsNumeric(J54_52.Text.Trim) Then
+            MsgBox("點貨數量異常!!")
+            J54_52.Focus()
+            J54_52.SelectAll()
+            Exit Sub
+        End If
         ' Stamps the list header with the user and the current time before the quantities are
         ' written, and only where J53_00 is '1'.
         DataModule.DataChang("update J53 set J53_08=@key1,J53_09=getdate() where J53_00='1' and J53_01=@key2 " _
@@ -218,8 +232,6 @@ Public Class KMJ703
         Dim i As Integer = 0
         Dim dr As DataRow
 
-        ' A non-numeric entry makes CDec throw here, before any J54 row is written but after the
-        ' J53 update above.
         Dim SK52 As Double = CDec(J54_52.Text.Trim)
         ' Spreads the counted quantity over the item's order lines in J54_50 order. Each line is
         ' filled up to its ordered J54_51, and once the count runs out the remaining lines get 0.
@@ -247,9 +259,11 @@ Public Class KMJ703
             End If
         Next
         RefreshGrid()
-        Grid2.Select(0)
-        J54_23.Text = Grid2(Grid2.CurrentRowIndex, 4).ToString.Trim
-        J54_52.Text = Grid2(Grid2.CurrentRowIndex, 2).ToString.Trim
+        If CType(Grid2.DataSource, DataTable).Rows.Count > 0 Then
+            Grid2.Select(0)
+            J54_23.Text = Grid2(Grid2.CurrentRowIndex, 4).ToString.Trim
+            J54_52.Text = Grid2(Grid2.CurrentRowIndex, 2).ToString.Trim
+        End If
         J54_52.Focus()
         J54_52.SelectAll()
 

@@ -25,6 +25,7 @@ Partial Public Class KMJ704
         Dim sqlcmd As New SqlCeCommand("", Conn2)
         If ChkTableExists("J54", sqlcmd) = True Then
             MsgBox("尚未下載揀貨單!!")
+            Conn2.Close()
             Me.Close()
             Exit Sub
         End If
@@ -34,6 +35,7 @@ Partial Public Class KMJ704
         ' With no downloaded pick lines there is nothing to upload, so the screen closes.
         If Rec <= 0 Then
             MsgBox("尚未下載揀貨單!!")
+            Conn2.Close()
             Me.Close()
             Exit Sub
         End If
@@ -102,6 +104,7 @@ Partial Public Class KMJ704
             ProgressBar1.Maximum = 100
             ProgressBar1.Value = 1
             MsgBox("讀取點貨資料失敗!!")
+            Conn.Close()
             Exit Sub
         End Try
         Conn.Close()
@@ -109,8 +112,15 @@ Partial Public Class KMJ704
         GetBarCode = String_ReturnCe("select J50_01 from J50 where 1=1 ")
         Conn2 = String_ReturnCe("select J50_02 from J50 where 1=1 ")
         ' The server and database names come from the local J50 table.
-        Connsql = New SqlConnection("Data Source=" + GetBarCode + ";Initial Catalog=" + Conn2 + ";Persist Security Info=True;User ID=sa;Password=<password>")
-        Connsql.Open()
+        Connsql = New SqlConnection("Data Source=" + GetBarCode + ";Initial Catalog=" + Conn2 + ";Persist Security Info=True;" + ConfigurationManager.AppSettings("ServerLogin"))
+        Try
+            Connsql.Open()
+        Catch ex As SqlException
+            Me.Enabled = True
+            ProgressBar1.Visible = False
+            MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
+            Exit Sub
+        End Try
         Dim sqlTran As SqlTransaction
 
         ' All selected orders go to the server in one transaction, so any failure undoes every
@@ -147,10 +157,10 @@ Partial Public Class KMJ704
                         Cmd.Parameters.Add("@I09_00", SqlDbType.NVarChar).Value = CStr(dr("J54_00"))
                         Cmd.Parameters.Add("@I09_01", SqlDbType.NVarChar).Value = CStr(dr("J54_05"))
                         Cmd.Parameters.Add("@I09_51", SqlDbType.NVarChar).Value = CStr(dr("J54_07"))
+                        ' If no I09 row matches, the factor stays 0 for this line.
+                        J24_52A = 0
                         Dim dr2 As SqlDataReader = Cmd.ExecuteReader()
                         If dr2.Read Then
-                            ' If no I09 row matches, J24_52A keeps the value from the previous
-                            ' line of this upload, or 0 for the first line.
                             J24_52A = CDec(dr2("I09_56"))
                         End If
                         dr2.Close()
@@ -172,6 +182,7 @@ Partial Public Class KMJ704
                     sqlTran.Rollback()
                     Me.Enabled = True
                     MsgBox("點貨資料上傳失敗!!")
+                    Conn.Close()
                     Exit Sub
                 End Try
                 Conn.Close()
@@ -210,6 +221,10 @@ Partial Public Class KMJ704
         Catch ex As SqlCeException
             sqlTran.Rollback()
             ShowCEErrors(ex)
+        Catch ex As SqlException
+            sqlTran.Rollback()
+            Me.Enabled = True
+            MsgBox("點貨資料上傳失敗!!")
         Finally
             Connsql.Close()
             ds.Clear()

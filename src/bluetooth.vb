@@ -203,7 +203,7 @@ Partial Public Class bluetooth
             ' The server and catalog names come from the J50 table on the device.
             dbcadress = String_ReturnCe("select J50_01 from J50 where 1=1 ")
             dbcUserID = String_ReturnCe("select J50_02 from J50 where 1=1 ")
-            Dim Sconn As New SqlConnection("Data Source=" & dbcadress & ";Initial Catalog=" & dbcUserID & ";Persist Security Info=True;User ID=sa;Password=<password>")
+            Dim Sconn As New SqlConnection("Data Source=" & dbcadress & ";Initial Catalog=" & dbcUserID & ";Persist Security Info=True;" & ConfigurationManager.AppSettings("ServerLogin"))
 
             Sconn.Open()
 
@@ -217,15 +217,16 @@ Partial Public Class bluetooth
             ' reprinted after a failure is not counted twice.
             shcPrt.Parameters.Add("@J23_51", SqlDbType.Int).Value = Integer.Parse(txtCount.Text.Trim())
             shcPrt.Parameters.Add("@J23_00", SqlDbType.NVarChar).Value = "1"
-            ' The pick number must have at least 11 characters, or Substring throws before the
-            ' update runs.
-            shcPrt.Parameters.Add("@J23_01A", SqlDbType.NVarChar).Value = J53_01A.Text.Trim.Substring(0, 11)
+            ' At most the first 11 characters of the pick number, as KMJ702 keeps them.
+            shcPrt.Parameters.Add("@J23_01A", SqlDbType.NVarChar).Value = Strings.Left(J53_01A.Text.Trim, 11)
 
             shcPrt.ExecuteNonQuery()
             Sconn.Close()
             Sconn.Dispose()
             drabeZo_log("貨單號 " & J53_01A.Text.Trim & "標籤列印完成", 0)
 
+        Catch ex As SqlException
+            MessageBox.Show("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!", "列印標籤", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
         Finally
             If hCom <> IntPtr.Zero Then
                 uniCloseComport(hCom)
@@ -264,6 +265,7 @@ Partial Public Class bluetooth
             Next
             If hCom = IntPtr.Zero Then
                 uniUnloadBTPort(hBt)
+                hBt = IntPtr.Zero
                 MessageBox.Show("Bluetooth open fial")
                 Cursor.Current = Cursors.Default
                 Return False

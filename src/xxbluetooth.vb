@@ -87,6 +87,10 @@ Public Class xxbluetooth
             Return
         End If
 
+        ' The link of an earlier send is closed before a new one is made.
+        If Not m_cli Is Nothing Then
+            m_cli.Close()
+        End If
         m_cli = New BluetoothClient
 
         m_cli.Authenticate = True
@@ -104,11 +108,10 @@ Public Class xxbluetooth
         info.Items.Add("Send Start!!")
 
         Dim bh As BluetoothAddress
-        ' Parse is outside the Try below, so malformed address text is not handled by those
-        ' catches.
-        bh = BluetoothAddress.Parse(address.Text.Trim)
 
         Try
+            ' Malformed address text makes Parse throw, and the catches below show it.
+            bh = BluetoothAddress.Parse(address.Text.Trim)
             Dim ac As AsyncCallback = New AsyncCallback(AddressOf ConnectCallback)
             ' Set before BeginConnect, because the callback can run before BeginConnect returns.
             m_connecting = True
@@ -232,8 +235,9 @@ Public Class xxbluetooth
             Return
         End If
 
-        ' Reset so that accept errors are rethrown rather than taken as a deliberate shutdown.
-        m_serverDisconnecting = False
+        ' Accept errors are rethrown unless an accept was still pending on the listener just
+        ' stopped: that one comes back later with an error, as a deliberate shutdown.
+        m_serverDisconnecting = m_serverAccepting
 
         ' Setup everything and start the Service.
         labelState.Text = "Listening..."
@@ -278,8 +282,8 @@ Public Class xxbluetooth
     Private Sub ServerAcceptCallback__Invokee(ByVal sender As Object, ByVal e As EventArgs)
         Dim ar As IAsyncResult = m_ServerAcceptCallback_ar
         Try
-            m_serverAccepting = False
             m_serverCli = m_serverListener.EndAcceptBluetoothClient(ar)
+            m_serverAccepting = False
 
         Catch ex As ObjectDisposedException
             ' During a deliberate shutdown these exceptions are expected and ignored; otherwise
@@ -336,7 +340,7 @@ Public Class xxbluetooth
             m_serverWtr = New IO.StreamWriter(m_serverStrm, m_serverEncoding)
         Catch ex As Exception
             MsgBox(ex.Message.ToString)
-
+            Return
         End Try
         labelState.Text = "Connected"
         ' Reading blocks, so it runs on the thread pool rather than the UI thread.
@@ -367,7 +371,8 @@ Public Class xxbluetooth
             End While
         Catch ex As IO.IOException
         Finally
-            StartServer()
+            ' This runs on the pool thread, so the restart goes to the UI thread.
+            labelState.Invoke(New MethodInvoker(AddressOf StartServer))
         End Try
     End Sub
 

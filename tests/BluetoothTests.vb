@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>Label printing (bluetooth, from KMJ702) and the Bluetooth transfer screen (xxbluetooth).</summary>
 Public Class BluetoothTests
     Private ReadOnly catalog As String = Erp.Seeded()
@@ -21,7 +19,7 @@ Public Class BluetoothTests
     End Sub
 
     ''' <summary>KMJ702's 列印標籤 for a chosen pick list; the label screen is handed to print.</summary>
-    Private Shared Sub OnLabelScreen(ByVal print As Action(Of bluetooth))
+    Private Shared Sub OnLabelScreen(ByVal print As Action(Of bluetooth), Optional ByVal number As String = "P202612160101")
         Ui.OnDialog = Sub(f As Form)
                           print(CType(f, bluetooth))
                           f.Close()
@@ -29,7 +27,7 @@ Public Class BluetoothTests
         Ui.Run(Sub()
                    Dim form As New KMJ702
                    form.Show()
-                   form.J53_01.Text = "P202612160101"
+                   form.J53_01.Text = number
                    Ui.Press(form.J53_01, Keys.Enter)
                    form.btnPrint.PerformClick()
                    form.Close()
@@ -54,7 +52,20 @@ Public Class BluetoothTests
     End Sub
 
     <Fact>
-    Public Sub Printing_refuses_bad_input_a_radio_that_is_off_and_an_unreachable_printer()
+    Public Sub Printing_adds_the_boxes_of_a_pick_list_with_a_short_number()
+        Erp.Exec(catalog, "insert into J23 (J23_00,J23_00A,J23_01,J23_01A,J23_02,J23_03,J23_16,J23_18,J23_51) values ('1','A','P9','P9','2026-12-16 10:00:00','C001','1','S01',0);" &
+                 "insert into J24 (J24_00,J24_00A,J24_01,J24_02,J24_04,J24_05,J24_07,J24_18,J24_49,J24_50,J24_51,J24_52) values ('1','A','P9','2026-12-16 10:00:00','1','I001','1','S01',1,1,2,0)")
+        Device.Download("P9")
+        OnLabelScreen(Sub(label As bluetooth)
+                          label.txtCount.Text = "1"
+                          label.Button1.PerformClick()
+                      End Sub, "P9")
+        Assert.StartsWith("揀貨單號：P9" & vbCrLf, File.ReadAllText(Path.Combine(printers, "001609964A4A"), Text.Encoding.Default))
+        Assert.Equal("1", Erp.Scalar(catalog, "select J23_51 from J23 where J23_01='P9'"))
+    End Sub
+
+    <Fact>
+    Public Sub Printing_refuses_bad_input_a_radio_that_is_off_and_an_unreachable_printer_or_server()
         OnLabelScreen(Sub(label As bluetooth)
                           For Each input As String() In {New String() {"", "1"}, New String() {"00:16:09:96:51:4A", "1"}, New String() {"001609964A4A", ""}, New String() {"001609964A4A", "0"}}
                               label.address.Text = input(0)
@@ -67,9 +78,12 @@ Public Class BluetoothTests
                           label.blueState.Text = "on"
                           Environment.SetEnvironmentVariable("DRABEZO_PRINTER_DIR", "/nonexistent")
                           label.Button1.PerformClick()
+                          Environment.SetEnvironmentVariable("DRABEZO_PRINTER_DIR", printers)
+                          DataModule.DataChang("update J50 set J50_01=@key1 where J50_00='1' ", "127.0.0.1,9", "", "")
+                          label.Button1.PerformClick()
                           Assert.True(label.Button1.Enabled)
                       End Sub)
-        Assert.Equal(New String() {"bluetooth", "請輸入MAC Address", "格式錯誤", "請輸入列印張數", "列印張數不可為零", "請先開啟藍芽!!", "Bluetooth open fial"}, Ui.Texts())
+        Assert.Equal(New String() {"bluetooth", "請輸入MAC Address", "格式錯誤", "請輸入列印張數", "列印張數不可為零", "請先開啟藍芽!!", "Bluetooth open fial", "連線失敗，請確認網路是否連線或主機IP、資料庫設定!!"}, Ui.Texts())
         Assert.Equal("0", Erp.Scalar(catalog, "select J23_51 from J23 where J23_01='P202612160101'"))
     End Sub
 
@@ -99,11 +113,19 @@ Public Class BluetoothTests
         Ui.Run(Sub()
                    form = New xxbluetooth
                    form.Show()
+                   form.address.Text = "00:16"
+                   form.Button2.PerformClick()
+                   form.address.Text = "00:16:09:96:51:4A"
                    form.Button1.PerformClick()
                End Sub)
+        Assert.Single(Ui.Texts())
+        Ui.Reset()
         Ui.WaitFor(Function() form.Button1.Text = "關", "the radio on")
+        ' A second 啟動服務 while the first still waits for a client.
+        Ui.Run(Sub() form.ButtonServerListen.PerformClick())
+        Ui.Run(Sub() form.ButtonServerListen.PerformClick())
+        Threading.Thread.Sleep(500)
         Ui.Run(Sub()
-                   form.ButtonServerListen.PerformClick()
                    form.sendStr.Text = "第一箱 OK"
                    form.Button2.PerformClick()
                End Sub)
@@ -113,9 +135,17 @@ Public Class BluetoothTests
         Dim items As Object() = form.info.Items.Cast(Of Object).ToArray()
         Assert.Contains("Get Stream", items)
         Assert.Equal(New Object() {"Send Start!!", "Connect Successful!!", "Data Sending...", "Data Sended"}, items.Where(Function(item) item <> "Get Stream").ToArray())
-        ' When the sending side closes, the service starts listening again.
-        CType(GetType(xxbluetooth).GetField("m_cli", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), InTheHand.Net.Sockets.BluetoothClient).Close()
-        Ui.WaitFor(Function() form.labelState.Text = "Listening...", "the service listening again")
+        ' Sending again closes the first link, so the service listens again; the new link is
+        ' refused, as the service is stopped until then. As on the device, controls may be
+        ' touched only from the thread that made them.
+        Control.CheckForIllegalCrossThreadCalls = True
+        Try
+            Ui.Run(Sub() form.Button2.PerformClick())
+            Ui.WaitFor(Function() form.labelState.Text = "Listening..." AndAlso Ui.Texts().Length = 3, "the service listening again")
+        Finally
+            Control.CheckForIllegalCrossThreadCalls = False
+        End Try
         Ui.Run(Sub() form.Close())
     End Sub
+
 End Class

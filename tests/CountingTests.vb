@@ -164,7 +164,10 @@ Public Class CountingTests
     <Fact>
     Public Sub Upload_skips_a_list_whose_status_changed_and_keeps_local_lists()
         Erp.Exec(catalog, "update J23 set J23_16='3' where J23_01='P202612160201'")
-        Upload("4710001", "8")
+        ' I002 has no unit factor: its stock quantity is 0, not the factor of the line before it.
+        Erp.Exec(catalog, "delete from I09 where I09_01='I002'")
+        Upload("4710001", "8", "4710002", "6")
+        Assert.Equal("60,36,0", Erp.Scalar(catalog, "select group_concat(J24_52A, ',') from (select * from J24 where J24_01='P202612160101' and J24_04<>'2' order by J24_50)"))
         Assert.Equal("點貨資料上傳完成!!", Ui.Texts()(1))
         Assert.Equal("3", Erp.Scalar(catalog, "select J23_16 from J23 where J23_01='P202612160201'"))
         Assert.Equal("0,0", Erp.Scalar(catalog, "select group_concat(J24_52, ',') from J24 where J24_01='P202612160201'"))

@@ -23,6 +23,10 @@ Public Class ResultsTests
                    Dim items As DataTable = CType(form.Grid2.DataSource, DataTable)
                    Assert.Equal("I001", items.Rows(0)("J54_05"))
                    Assert.Equal("4710001", form.J54_23.Text)
+                   ' A count that is not a number is refused before the list is stamped.
+                   form.J54_52.Text = ""
+                   Ui.Press(form.J54_52, Keys.Enter)
+                   Assert.Equal("", Device.Local("select J53_08 from J53 where J53_01='P202612160101'"))
 
                    form.J54_52.Text = "7"
                    Ui.Press(form.J54_52, Keys.Enter)
@@ -41,7 +45,7 @@ Public Class ResultsTests
                    Assert.False(form.MenuItem2.Enabled)
                    form.Close()
                End Sub)
-        Assert.Empty(Ui.Texts())
+        Assert.Equal(New String() {"點貨數量異常!!"}, Ui.Texts())
         Assert.Equal("Amy", Device.Local("select J53_08 from J53 where J53_01='P202612160101'"))
         Assert.NotEqual("", Device.Local("select J53_09 from J53 where J53_01='P202612160101'"))
     End Sub
@@ -81,18 +85,22 @@ Public Class ResultsTests
         Assert.Equal(New String() {"請選擇要刪除的單號!!", "請選擇要新增的單號!!", "至少選擇一筆揀貨單號!!"}, Ui.Texts())
     End Sub
 
-    Private Sub UploadFirstList()
+    ''' <summary>Uploads P202612160101 counted as ordered; True when the screen is usable after.</summary>
+    Private Function UploadFirstList() As Boolean
         DataModule.DataChang("update J54 set J54_52=J54_51 where J54_01=@key1 ", "P202612160101", "", "")
         DataModule.DataChang("update J53 set J53_08=@key1,J53_09=getdate() where J53_01=@key2 ", "U0001", "P202612160101", "")
+        Dim enabled As Boolean
         Ui.Run(Sub()
                    Dim form As New KMJ704
                    form.Show()
                    form.ListBox1.SelectedIndex = 1
                    form.btnDel.PerformClick()
                    form.MenuItem2.PerformClick()
+                   enabled = form.Enabled
                    form.Close()
                End Sub)
-    End Sub
+        Return enabled
+    End Function
 
     <Fact>
     Public Sub KMJ704_uploads_the_lists_left_in_the_upper_list()
@@ -103,6 +111,21 @@ Public Class ResultsTests
         Assert.Equal(Today, CDate(Erp.Scalar(catalog, "select J23_09 from J23 where J23_01='P202612160101'")).Date)
         Assert.Equal("1", Erp.Scalar(catalog, "select J23_16 from J23 where J23_01='P202612160201'"))
         Assert.Equal("2", Device.Local("select count(*) from J53 where 1=1 "))
+    End Sub
+
+    <Fact>
+    Public Sub KMJ704_writes_no_stock_quantity_for_a_line_without_a_unit_factor()
+        Erp.Exec(catalog, "delete from I09 where I09_01='I002'")
+        UploadFirstList()
+        Assert.Equal("5|60,3|36,8|0", Erp.Scalar(catalog, "select group_concat(J24_52 || '|' || J24_52A, ',') from (select * from J24 where J24_01='P202612160101' and J24_04<>'2' order by J24_50)"))
+    End Sub
+
+    <Fact>
+    Public Sub KMJ704_rolls_back_and_says_so_when_the_server_refuses_the_status()
+        Erp.Exec(catalog, "create trigger refuse before update of J23_16 on J23 begin select raise(abort, 'refused'); end")
+        Assert.True(UploadFirstList())
+        Assert.Equal(New String() {"點貨資料上傳失敗!!"}, Ui.Texts())
+        Assert.Equal("0,0,0,0", Erp.Scalar(catalog, "select group_concat(J24_52, ',') from J24 where J24_01='P202612160101'"))
     End Sub
 
     <Fact>
