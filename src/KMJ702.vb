@@ -106,7 +106,7 @@ Public Class KMJ702
         End If
     End Sub
 
-    Private Sub J54_22_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles J53_06.GotFocus
+    Private Sub J53_06_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles J53_06.GotFocus
 
     End Sub
 
@@ -210,7 +210,7 @@ Public Class KMJ702
 
     End Sub
 
-    Private Sub Grid1_Clicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles Grid1.Click
+    Private Sub Grid1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Grid1.Click
 
         Try
             ' Acts only when the tapped row is already current. A tap on a new row is handled by
@@ -255,16 +255,16 @@ Public Class KMJ702
         J54_52.Focus()
         J54_52.SelectAll()
 
-        ' Stored after the fields are loaded so Grid1_Clicked can recognise a second tap on the
+        ' Stored after the fields are loaded so Grid1_Click can recognise a second tap on the
         ' same row.
         RowIndex.Text = CStr(Grid1.CurrentRowIndex)
     End Sub
 
-    Private Sub J54_22_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles J53_06.KeyDown
+    Private Sub J53_06_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles J53_06.KeyDown
 
     End Sub
 
-    Private Sub J54_52s_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles J54_52.KeyDown
+    Private Sub J54_52_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles J54_52.KeyDown
         If e.KeyCode = 13 Then
             UpdateJ54()
         End If
@@ -345,7 +345,7 @@ Public Class KMJ702
         tc9.MappingName = "state"
         tc9.Width = CInt(Screen.PrimaryScreen.Bounds.Width * 0.041666666666666664)
         ' This Add order fixes the column positions read by Grid1.Item in SetGridCurrentCell,
-        ' Grid1_Clicked and Grid1_CurrentCellChanged.
+        ' Grid1_Click and Grid1_CurrentCellChanged.
         ts.GridColumnStyles.Add(tc2)
         ts.GridColumnStyles.Add(tc6)
         ts.GridColumnStyles.Add(tc7)
@@ -524,7 +524,7 @@ Public Class KMJ702
         DataModule.DrawLabelOnPictureBox(Me.PictureBox1, e.Graphics)
     End Sub
 
-    Private Sub BtnExit_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnExit.Click
+    Private Sub BtnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnExit.Click
         Me.Close()
     End Sub
 

@@ -197,7 +197,7 @@ Public Class KMJ703
     End Sub
 
 
-    Private Sub J54_52c_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles J54_52.KeyDown
+    Private Sub J54_52_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles J54_52.KeyDown
         If e.KeyCode = Keys.Enter Then
             UpdateJ54()
         End If

@@ -4,7 +4,7 @@ Imports InTheHand.Net.Bluetooth
 
 Public Class xxbluetooth
 
-    Sub login_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Sub xxbluetooth_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         address.Text = "00:16:09:96:51:4A"
 
@@ -223,7 +223,7 @@ Public Class xxbluetooth
     Private Sub StartServer()
         ' StartServer is re-entered from the receive loop, so the previous listener and client are
         ' torn down first.
-        newBluetoothServer()
+        StopBluetoothServer()
         m_serverCli = New BluetoothClient
 
         info.Items.Clear()
@@ -377,7 +377,7 @@ Public Class xxbluetooth
     End Sub
 
 
-    Public Sub newBluetoothServer()
+    Public Sub StopBluetoothServer()
 
         If Not m_serverListener Is Nothing Then
             m_serverListener.Stop()
