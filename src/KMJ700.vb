@@ -38,10 +38,10 @@ Public Class KMJ700
         End Try
         Dim filename1 As String = "\Program Files\drabeZo\cmartlog.txt"
         If System.IO.File.Exists(filename1) Then
-            Dim strLength As New IO.FileInfo(filename1)
+            Dim logFile As New IO.FileInfo(filename1)
             ' "/" divides as floating point and CInt rounds half to even, so 1536 bytes gives 1.5
             ' and shows "2KB", while 512 bytes or less shows "0KB".
-            flength.Text = CInt(strLength.Length / 1024).ToString.Trim & "KB"
+            flength.Text = CInt(logFile.Length / 1024).ToString.Trim & "KB"
         Else
             flength.Text = "0KB"
         End If
@@ -87,8 +87,8 @@ Public Class KMJ700
             MsgBox("清除記錄檔完成!!")
             Dim filename1 As String = "\Program Files\drabeZo\cmartlog.txt"
             If System.IO.File.Exists(filename1) Then
-                Dim strLength As New IO.FileInfo(filename1)
-                flength.Text = CInt(strLength.Length / 1024).ToString.Trim & "KB"
+                Dim logFile As New IO.FileInfo(filename1)
+                flength.Text = CInt(logFile.Length / 1024).ToString.Trim & "KB"
             Else
                 flength.Text = "0KB"
             End If

@@ -23,7 +23,7 @@ Public Class KMJ701
         Dim conn As SqlConnection
         Dim connCE As SqlCeConnection
         Dim sqlcmdCE As SqlCeCommand
-        Dim y, date1 As String
+        Dim pickNoA, pickNo As String
         Dim sql, cn2 As String
         Dim da As SqlDataAdapter
         Dim rowJ23, rowJ24 As DataRow
@@ -32,9 +32,9 @@ Public Class KMJ701
         Dim sqlcmd As SqlCommand
         Dim sql24 As String
 
-        Dim st1, st2, st3 As String
-        Dim vst1 As String
-        Dim ok As SqlCeEngine
+        Dim host, database, connStrCE As String
+        Dim pickNoList As String
+        Dim engine As SqlCeEngine
 
         ' Without at least one number there is nothing to download.
         If Me.J23_list.Items.Count <= 0 Then
@@ -56,35 +56,35 @@ Public Class KMJ701
         ' somewhere to run.
         If File.Exists("\program files\drabezo\cmartmb.sdf") Then
         Else
-            st3 = "Data Source =\program files\drabezo\cmartmb.sdf; Password =<password>"
-            ok = New SqlCeEngine(st3)
-            ok.CreateDatabase()
-            ok.Dispose()
+            connStrCE = "Data Source =\program files\drabezo\cmartmb.sdf; Password =<password>"
+            engine = New SqlCeEngine(connStrCE)
+            engine.CreateDatabase()
+            engine.Dispose()
         End If
 
         ds = New DataSet
 
         ' Server name and catalog come from the local J50 table, so the local database must
         ' already hold them.
-        st1 = String_ReturnCe("select J50_01 from J50 where 1=1 ")
-        st2 = String_ReturnCe("select J50_02 from J50 where 1=1 ")
-        conn = New SqlConnection("Data Source=" & st1 & ";Initial Catalog=" & st2 & ";Persist Security Info=True;" & ConfigurationManager.AppSettings("ServerLogin"))
+        host = String_ReturnCe("select J50_01 from J50 where 1=1 ")
+        database = String_ReturnCe("select J50_02 from J50 where 1=1 ")
+        conn = New SqlConnection("Data Source=" & host & ";Initial Catalog=" & database & ";Persist Security Info=True;" & ConfigurationManager.AppSettings("ServerLogin"))
         drabeZo_log("建立下載連線", 0)
         Try
             conn.Open()
             Dim k As Integer
-            vst1 = ""
+            pickNoList = ""
             For k = 0 To Me.J23_list.Items.Count - 1
-                If vst1 <> "" Then
-                    vst1 = vst1 + ","
+                If pickNoList <> "" Then
+                    pickNoList = pickNoList + ","
                 End If
                 ' Each number is quoted and its quotes are doubled, e.g. A1 and B'2 become
                 ' 'A1','B''2', for use inside the IN lists.
-                vst1 = vst1 + "'" + Me.J23_list.Items(k).ToString.Replace("'", "''") + "'"
+                pickNoList = pickNoList + "'" + Me.J23_list.Items(k).ToString.Replace("'", "''") + "'"
             Next
             ' The bar's maximum is the number of J24 lines for the listed numbers, with no status
             ' filter; each J54 row inserted below advances it by one.
-            Me.ProgressBar1.Maximum = CInt(String_Return("select count(*) from J24 where J24_01 in (" & vst1 & ") "))
+            Me.ProgressBar1.Maximum = CInt(String_Return("select count(*) from J24 where J24_01 in (" & pickNoList & ") "))
             sql = ""
             ' The filter on J24_04 turns the J24 left join into a match requirement, so a header
             ' is downloaded only if J23_16 is '1' and it has at least one line with status 1, 3,
@@ -96,7 +96,7 @@ Public Class KMJ701
                  & "left join V32 j3 on j3.V32_01=J23_15 and j3.V32_03='J3' " _
                  & "left join V_V32A v25 on v25.V32_01=J23_06 and v25.V32_03='25' " _
                  & "left join V08 on V08_00=J23_00 and V08_01=J23_00A " _
-                 & "where J23_16='1' and J24_04 in ('1','3','4','6','8') and J23_01 in (" & vst1 & ") "
+                 & "where J23_16='1' and J24_04 in ('1','3','4','6','8') and J23_01 in (" & pickNoList & ") "
 
             da = New SqlDataAdapter(sql, conn)
             da.Fill(ds, "J23")
@@ -111,7 +111,7 @@ Public Class KMJ701
                 Me.ProgressBar1.Value = 1
 
                 MsgBox("查無符合的揀貨單號!!")
-                drabeZo_log("查無符合的揀貨單號：" + vst1, 0)
+                drabeZo_log("查無符合的揀貨單號：" + pickNoList, 0)
                 drabeZo_log("***揀貨單下載作業結束***", 2)
                 conn.Close()
                 Exit Sub
@@ -204,8 +204,8 @@ Public Class KMJ701
             For Each rowJ23 In ds.Tables("J23").Rows
                 ' J23_01A is held here because every J54 row of this header takes it as J54_01A;
                 ' J23_01 is held for the completion log.
-                y = CheckNull_Nam(rowJ23, "J23_01A")
-                date1 = CheckNull_Nam(rowJ23, "J23_01")
+                pickNoA = CheckNull_Nam(rowJ23, "J23_01A")
+                pickNo = CheckNull_Nam(rowJ23, "J23_01")
                 sqlcmdCE.CommandText = "insert J53 values(@J53_00,@J53_00A,@J53_01,@J53_01A,@J53_02,@J53_03,@J53_06,@J53_07,@J53_08,@J53_09,@J53_10,@J53_18,@J53_21,@J53_22,@J53_23,@J53_24,@J53_25) "
                 sqlcmdCE.Parameters.Clear()
                 sqlcmdCE.Parameters.Add("@J53_00", SqlDbType.NVarChar).Value = CheckNull_Nam(rowJ23, "J23_00")
@@ -260,7 +260,7 @@ Public Class KMJ701
                         sqlcmdCE.Parameters.Add("@J54_00", SqlDbType.NVarChar).Value = CheckNull_Nam(rowJ24, "J24_00")
                         sqlcmdCE.Parameters.Add("@J54_00A", SqlDbType.NVarChar).Value = CheckNull_Nam(rowJ24, "J24_00A")
                         sqlcmdCE.Parameters.Add("@J54_01", SqlDbType.NVarChar).Value = CheckNull_Nam(rowJ24, "J24_01")
-                        sqlcmdCE.Parameters.Add("@J54_01A", SqlDbType.NVarChar).Value = y
+                        sqlcmdCE.Parameters.Add("@J54_01A", SqlDbType.NVarChar).Value = pickNoA
                         sqlcmdCE.Parameters.Add("@J54_02", SqlDbType.DateTime).Value = CDate(rowJ24("J24_02"))
                         sqlcmdCE.Parameters.Add("@J54_04", SqlDbType.NVarChar).Value = CheckNull_Nam(rowJ24, "J24_04")
                         sqlcmdCE.Parameters.Add("@J54_05", SqlDbType.NVarChar).Value = CheckNull_Nam(rowJ24, "J24_05")
@@ -294,7 +294,7 @@ Public Class KMJ701
                     Exit Sub
                 End Try
                 conn.Close()
-                drabeZo_log("揀貨單" + date1 + "下載完成", 0)
+                drabeZo_log("揀貨單" + pickNo + "下載完成", 0)
 
                 ' Writes the signed-in user into J23_24 on the server only after this list's lines
                 ' are stored locally.

@@ -372,7 +372,7 @@ Public Class KMJ702
         End If
 
         '點貨數的檢查-安全庫存量
-        Dim ImsgIpointQTY As String
+        Dim safetyQTY As String
         Try
             Dim chkValue1, chkValue2 As Double
             chkValue2 = CDec(J54_52.Text)
@@ -386,12 +386,12 @@ Public Class KMJ702
             End If
             ' When I04 gives a positive I04_69, counts below it are rejected. An empty result
             ' means no lower limit.
-            ImsgIpointQTY = DataModule.String_Return("select I04_69 from I04 where I04_01='" & J54_05.Text.Trim.Replace("'", "''") & "'")
+            safetyQTY = DataModule.String_Return("select I04_69 from I04 where I04_01='" & J54_05.Text.Trim.Replace("'", "''") & "'")
             chkValue1 = 0
-            If ImsgIpointQTY = "" Then
+            If safetyQTY = "" Then
                 chkValue1 = 0
             Else
-                chkValue1 = CDec(ImsgIpointQTY)
+                chkValue1 = CDec(safetyQTY)
             End If
 
             If chkValue1 > 0 And chkValue1 > chkValue2 Then
@@ -466,14 +466,14 @@ Public Class KMJ702
         Dim i As Integer
         Dim drr As DataRow
         i = 0
-        Dim msgQTY As Double = CDec(J54_52.Text.Trim)
+        Dim restQTY As Double = CDec(J54_52.Text.Trim)
         Dim itotalQTY As Double = CDec(J54_52.Text.Trim)
         ' With adding chosen, 3 already counted plus 2 entered gives a total of 5 to spread.
         If bChkOldQty = True Then
-            msgQTY += iOldQTY
+            restQTY += iOldQTY
             itotalQTY += iOldQTY
         End If
-        Dim CHKViewQTY As Double = 0
+        Dim orderQTY As Double = 0
         ' Spreads the entered total over this item's rows for this unit, in J54_01, J54_50 order.
         ' Each row is filled up to its J54_51, and the last row takes whatever is left, even past
         ' its J54_51. Once the total runs out, the rows after are set to 0, so every call rewrites
@@ -481,18 +481,18 @@ Public Class KMJ702
         ' gives 4 and 0.
         For i = 0 To ds.Tables("J54a").Rows.Count - 1
             drr = ds.Tables("J54a").Rows(i)
-            CHKViewQTY = CHKViewQTY + CDbl(drr("J54_51"))
-            If msgQTY > CDbl(drr("J54_51")) Then
+            orderQTY = orderQTY + CDbl(drr("J54_51"))
+            If restQTY > CDbl(drr("J54_51")) Then
                 If i = ds.Tables("J54a").Rows.Count - 1 Then
-                    DataModule.DataChang("update J54 set J54_52=@key1 where J54_01=@key2 and J54_50=@key3 ", msgQTY, drr("J54_01"), drr("J54_50"))
-                    msgQTY = 0
+                    DataModule.DataChang("update J54 set J54_52=@key1 where J54_01=@key2 and J54_50=@key3 ", restQTY, drr("J54_01"), drr("J54_50"))
+                    restQTY = 0
                 Else
                     DataModule.DataChang("update J54 set J54_52=@key1 where J54_01=@key2 and J54_50=@key3 ", drr("J54_51"), drr("J54_01"), drr("J54_50"))
-                    msgQTY = msgQTY - CDbl(drr("J54_51"))
+                    restQTY = restQTY - CDbl(drr("J54_51"))
                 End If
             Else
-                DataModule.DataChang("update J54 set J54_52=@key1 where J54_01=@key2 and J54_50=@key3 ", msgQTY, drr("J54_01"), drr("J54_50"))
-                msgQTY = 0
+                DataModule.DataChang("update J54 set J54_52=@key1 where J54_01=@key2 and J54_50=@key3 ", restQTY, drr("J54_01"), drr("J54_50"))
+                restQTY = 0
             End If
         Next
         ' These are DataTable column positions from the select in RefreshGrid (6 = J54_08, 7 =
@@ -502,12 +502,12 @@ Public Class KMJ702
         CType(Grid1.DataSource, DataTable).Rows(Grid1.CurrentRowIndex)(6) = IIf(J54_08.Checked, "V", "")
         ' The mark compares the new total with the summed J54_51 of all rows for this item and
         ' unit, the same test RefreshGrid uses for state.
-        If itotalQTY <> CHKViewQTY Then
+        If itotalQTY <> orderQTY Then
             CType(Grid1.DataSource, DataTable).Rows(Grid1.CurrentRowIndex)(7) = "*"
         Else
             CType(Grid1.DataSource, DataTable).Rows(Grid1.CurrentRowIndex)(7) = ""
         End If
-        If itotalQTY <> CHKViewQTY Then
+        If itotalQTY <> orderQTY Then
             MsgBox("注意：點貨數已更新，[點貨數]與[訂貨數]不同!! ")
         Else
             MsgBox("點貨數已更新!!")
@@ -608,15 +608,15 @@ Public Class KMJ702
                  " where 1=1  " & _
                  " group by J54_01A,J54_21,J54_22,J54_23,J54_05,J54_08,J54_07,J54_07A" & _
                  " ) T where state='*' "
-        Dim TmsgK3 As New request
+        Dim confirmUpload As New request
         If CInt(DataModule.String_ReturnCe(strSQL)) > 0 Then
-            TmsgK3.Msg2.Text = "尚有[訂單數]與[點貨數]不同資料!!"
-            TmsgK3.Msg.Text = "是否確定要上傳點貨資料?"
+            confirmUpload.Msg2.Text = "尚有[訂單數]與[點貨數]不同資料!!"
+            confirmUpload.Msg.Text = "是否確定要上傳點貨資料?"
         Else
-            TmsgK3.Msg.Text = "確定要上傳點貨資料?"
+            confirmUpload.Msg.Text = "確定要上傳點貨資料?"
         End If
-        TmsgK3.ShowDialog()
-        If TmsgK3.YN.Text.Trim <> "Y" Then
+        confirmUpload.ShowDialog()
+        If confirmUpload.YN.Text.Trim <> "Y" Then
             DataModule.drabeZo_log("點貨資料上傳取消", 0)
             DataModule.drabeZo_log("***點貨上傳作業結束***", 2)
             Exit Sub
@@ -679,9 +679,9 @@ Public Class KMJ702
         End Try
 
         ' J50 supplies the server and database name for the connection.
-        Dim strCEconn As String = DataModule.String_ReturnCe("select J50_01 from J50 where 1=1 ")
-        Dim sqldatab As String = DataModule.String_ReturnCe("select J50_02 from J50 where 1=1 ")
-        Dim cn As SqlConnection = New SqlConnection("Data Source=" & strCEconn & ";Initial Catalog=" & sqldatab & ";Persist Security Info=True;" & ConfigurationManager.AppSettings("ServerLogin"))
+        Dim host As String = DataModule.String_ReturnCe("select J50_01 from J50 where 1=1 ")
+        Dim database As String = DataModule.String_ReturnCe("select J50_02 from J50 where 1=1 ")
+        Dim cn As SqlConnection = New SqlConnection("Data Source=" & host & ";Initial Catalog=" & database & ";Persist Security Info=True;" & ConfigurationManager.AppSettings("ServerLogin"))
         DataModule.drabeZo_log("建立上傳連線", 0)
         Try
             cn.Open()
@@ -868,10 +868,10 @@ Public Class KMJ702
                 MsgBox(UL_msg)
                 ' The upload already succeeded here, so only the local delete is offered again.
                 If UL_msg = "刪除 PDA 揀貨單失敗!!請手動刪除揀貨單!!" Then
-                    Dim TmsgF1 As New request
-                    TmsgF1.Msg.Text = "確定要刪除揀貨單資料?"
-                    TmsgF1.ShowDialog()
-                    If TmsgF1.YN.Text.Trim = "Y" Then
+                    Dim confirmDelete As New request
+                    confirmDelete.Msg.Text = "確定要刪除揀貨單資料?"
+                    confirmDelete.ShowDialog()
+                    If confirmDelete.YN.Text.Trim = "Y" Then
                         DataModule.DataChang("delete J53", "", "", "")
                         DataModule.DataChang("delete J54", "", "", "")
                         MsgBox("刪除揀貨單資料完成!!")
@@ -879,7 +879,7 @@ Public Class KMJ702
                         Dim form As New KMJ701
                         form.ShowDialog()
                     End If
-                    TmsgF1.Dispose()
+                    confirmDelete.Dispose()
                 End If
             Else
                 MsgBox(ex.Message.ToString)

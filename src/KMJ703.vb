@@ -232,7 +232,7 @@ Public Class KMJ703
         Dim i As Integer = 0
         Dim dr As DataRow
 
-        Dim SK52 As Double = CDec(J54_52.Text.Trim)
+        Dim restQTY As Double = CDec(J54_52.Text.Trim)
         ' Spreads the counted quantity over the item's order lines in J54_50 order. Each line is
         ' filled up to its ordered J54_51, and once the count runs out the remaining lines get 0.
         ' For example, a count of 7 over lines ordered 3, 2, 4 writes 3, 2, 2.
@@ -240,22 +240,22 @@ Public Class KMJ703
             dr = Ds.Tables("J54a").Rows(i)
             ' When the count equals the ordered quantity, the else branch writes it and zeroes the
             ' rest.
-            If SK52 > CDbl(dr("J54_51")) Then
+            If restQTY > CDbl(dr("J54_51")) Then
                 ' Only the last line takes any excess, so a count of 10 over 3, 2, 4 writes 3, 2,
                 ' 5.
                 If i = Ds.Tables("J54a").Rows.Count - 1 Then
                     DataModule.DataChang("update J54 set J54_52=@key1 where J54_01=@key2 and J54_50=@key3 " _
-                       , SK52, J53_01.Text.Trim, dr("J54_50"))
-                    SK52 = 0.0
+                       , restQTY, J53_01.Text.Trim, dr("J54_50"))
+                    restQTY = 0.0
                 Else
                     DataModule.DataChang("update J54 set J54_52=@key1 where J54_01=@key2 and J54_50=@key3 " _
                        , dr("J54_51"), J53_01.Text.Trim, dr("J54_50"))
-                    SK52 -= CDbl(dr("J54_51"))
+                    restQTY -= CDbl(dr("J54_51"))
                 End If
             Else
                 DataModule.DataChang("update J54 set J54_52=@key1 where J54_01=@key2 and J54_50=@key3 " _
-                               , SK52, J53_01.Text.Trim, dr("J54_50"))
-                SK52 = 0.0
+                               , restQTY, J53_01.Text.Trim, dr("J54_50"))
+                restQTY = 0.0
             End If
         Next
         RefreshGrid()

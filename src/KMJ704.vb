@@ -69,8 +69,8 @@ Partial Public Class KMJ704
 
         Dim ConnStr As String
         Dim Connsql As SqlConnection
-        Dim Conn2 As String
-        Dim GetBarCode As String
+        Dim database As String
+        Dim host As String
         ConnStr = "Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> "
         Dim Conn As New SqlCeConnection(ConnStr)
 
@@ -109,10 +109,10 @@ Partial Public Class KMJ704
         End Try
         Conn.Close()
 
-        GetBarCode = String_ReturnCe("select J50_01 from J50 where 1=1 ")
-        Conn2 = String_ReturnCe("select J50_02 from J50 where 1=1 ")
+        host = String_ReturnCe("select J50_01 from J50 where 1=1 ")
+        database = String_ReturnCe("select J50_02 from J50 where 1=1 ")
         ' The server and database names come from the local J50 table.
-        Connsql = New SqlConnection("Data Source=" + GetBarCode + ";Initial Catalog=" + Conn2 + ";Persist Security Info=True;" + ConfigurationManager.AppSettings("ServerLogin"))
+        Connsql = New SqlConnection("Data Source=" + host + ";Initial Catalog=" + database + ";Persist Security Info=True;" + ConfigurationManager.AppSettings("ServerLogin"))
         Try
             Connsql.Open()
         Catch ex As SqlException
@@ -133,7 +133,7 @@ Partial Public Class KMJ704
             Dim DRM As DataRow
             For Each DRM In ds.Tables("J53").Rows
 
-                Dim J24_52A As Double
+                Dim dSO_Unit_Quantity_To_Stock_Unit As Double
                 Try
                     Conn.Open()
                     Dim strSql As String
@@ -158,10 +158,10 @@ Partial Public Class KMJ704
                         Cmd.Parameters.Add("@I09_01", SqlDbType.NVarChar).Value = CStr(dr("J54_05"))
                         Cmd.Parameters.Add("@I09_51", SqlDbType.NVarChar).Value = CStr(dr("J54_07"))
                         ' If no I09 row matches, the factor stays 0 for this line.
-                        J24_52A = 0
+                        dSO_Unit_Quantity_To_Stock_Unit = 0
                         Dim dr2 As SqlDataReader = Cmd.ExecuteReader()
                         If dr2.Read Then
-                            J24_52A = CDec(dr2("I09_56"))
+                            dSO_Unit_Quantity_To_Stock_Unit = CDec(dr2("I09_56"))
                         End If
                         dr2.Close()
 
@@ -174,7 +174,7 @@ Partial Public Class KMJ704
                         Cmd.Parameters.Add("@J24_52", SqlDbType.Decimal).Value = CDec(dr("J54_52"))
                         ' J24_52A is the counted quantity times the I09_56 factor of the matching
                         ' item; for example, J54_52 = 3 and I09_56 = 12.5 give 37.5.
-                        Cmd.Parameters.Add("@J24_52A", SqlDbType.Decimal).Value = CDec(dr("J54_52")) * J24_52A
+                        Cmd.Parameters.Add("@J24_52A", SqlDbType.Decimal).Value = CDec(dr("J54_52")) * dSO_Unit_Quantity_To_Stock_Unit
                         Cmd.ExecuteNonQuery()
                         ProgressBar1.Value += 1
                     Next
@@ -205,9 +205,9 @@ Partial Public Class KMJ704
             ' failed to reach the server.
             sqlTran.Commit()
             '刪除揀貨資料
-            Dim GetData As String
-            GetData = String_ReturnCe("select J50_04 from J50 where 1=1 ")
-            If GetData = "Y" Then
+            Dim J50_04 As String
+            J50_04 = String_ReturnCe("select J50_04 from J50 where 1=1 ")
+            If J50_04 = "Y" Then
                 ' When J50_04 is "Y", every local order is deleted, including those left in
                 ' ListBox2.
                 DataChang("delete J53 ", "", "", "")
@@ -238,7 +238,7 @@ Partial Public Class KMJ704
             Dim i As Integer
             i = Me.ListBox1.SelectedIndex
             Dim I2 As Integer = 0
-            Dim jbo As Boolean = True
+            Dim atEnd As Boolean = True
             If ListBox2.Items.Count = 0 Then
                 Me.ListBox2.Items.Add(Me.ListBox1.Items(Me.ListBox1.SelectedIndex).ToString)
             Else
@@ -247,12 +247,12 @@ Partial Public Class KMJ704
                     ' in ascending string order. With nothing selected, SelectedIndex is -1 and
                     ' the Catch shows the message.
                     If ListBox2.Items(I2).ToString > ListBox1.Items(Me.ListBox1.SelectedIndex).ToString Then
-                        jbo = False
+                        atEnd = False
                         Me.ListBox2.Items.Insert(I2, Me.ListBox1.Items(Me.ListBox1.SelectedIndex).ToString)
                         Exit For
                     End If
                 Next I2
-                If jbo = True Then
+                If atEnd = True Then
                     Me.ListBox2.Items.Add(Me.ListBox1.Items(Me.ListBox1.SelectedIndex).ToString)
                 End If
             End If
@@ -267,19 +267,19 @@ Partial Public Class KMJ704
             Dim i As Integer
             i = Me.ListBox2.SelectedIndex
             Dim I2 As Integer = 0
-            Dim jbo As Boolean = True
+            Dim atEnd As Boolean = True
             If ListBox1.Items.Count = 0 Then
                 Me.ListBox1.Items.Add(Me.ListBox2.Items(Me.ListBox2.SelectedIndex).ToString)
             Else
                 For I2 = 0 To ListBox1.Items.Count - 1
                     ' This mirrors btnDel and keeps ListBox1 in ascending string order.
                     If ListBox1.Items(I2).ToString > ListBox2.Items(Me.ListBox2.SelectedIndex).ToString Then
-                        jbo = False
+                        atEnd = False
                         Me.ListBox1.Items.Insert(I2, Me.ListBox2.Items(Me.ListBox2.SelectedIndex).ToString)
                         Exit For
                     End If
                 Next I2
-                If jbo = True Then
+                If atEnd = True Then
                     Me.ListBox1.Items.Add(Me.ListBox2.Items(Me.ListBox2.SelectedIndex).ToString)
                 End If
             End If

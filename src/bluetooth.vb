@@ -129,12 +129,12 @@ Partial Public Class bluetooth
             Dim szListTitleFormat As String = String.Empty
             ' The template is read and sent with the same Encoding.Default, so the printer gets
             ' the template text in the device's default code page.
-            Dim Stream As New StreamReader(PrintFile, Encoding.Default)
+            Dim reader As New StreamReader(PrintFile, Encoding.Default)
             Try
-                szListTitleFormat = Stream.ReadToEnd()
+                szListTitleFormat = reader.ReadToEnd()
             Finally
-                If (Stream IsNot Nothing) Then
-                    CType(Stream, IDisposable).Dispose()
+                If (reader IsNot Nothing) Then
+                    CType(reader, IDisposable).Dispose()
                 End If
             End Try
             Dim dwErr As UInt32 = 0
@@ -199,11 +199,11 @@ Partial Public Class bluetooth
                 End If
             Next
 
-            Dim dbcUserID As String, dbcadress As String
+            Dim dbcDatabase As String, dbcadress As String
             ' The server and catalog names come from the J50 table on the device.
             dbcadress = String_ReturnCe("select J50_01 from J50 where 1=1 ")
-            dbcUserID = String_ReturnCe("select J50_02 from J50 where 1=1 ")
-            Dim Sconn As New SqlConnection("Data Source=" & dbcadress & ";Initial Catalog=" & dbcUserID & ";Persist Security Info=True;" & ConfigurationManager.AppSettings("ServerLogin"))
+            dbcDatabase = String_ReturnCe("select J50_02 from J50 where 1=1 ")
+            Dim Sconn As New SqlConnection("Data Source=" & dbcadress & ";Initial Catalog=" & dbcDatabase & ";Persist Security Info=True;" & ConfigurationManager.AppSettings("ServerLogin"))
 
             Sconn.Open()
 
