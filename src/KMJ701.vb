@@ -85,7 +85,6 @@ Public Class KMJ701
             ' The bar's maximum is the number of J24 lines for the listed numbers, with no status
             ' filter; each J54 row inserted below advances it by one.
             Me.ProgressBar1.Maximum = CInt(String_Return("select count(*) from J24 where J24_01 in (" & pickNoList & ") "))
-            sql = ""
             ' The filter on J24_04 turns the J24 left join into a match requirement, so a header
             ' is downloaded only if J23_16 is '1' and it has at least one line with status 1, 3,
             ' 4, 6 or 8.

@@ -50,7 +50,7 @@ Public Class KMJ702
         Dim cm As SqlCeCommand
         Dim dr As SqlCeDataReader
 
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             ' Runs first with the typed text, so the grid already lists this pick list's rows when
             ' the lookup succeeds.
             RefreshGrid()
@@ -100,7 +100,7 @@ Public Class KMJ702
                 End If
             Catch ex As Exception
                 cn.Close()
-                MsgBox(ex.Message.ToString)
+                MsgBox(ex.Message)
             End Try
 
         End If
@@ -116,7 +116,7 @@ Public Class KMJ702
 
     Private Sub J54_23_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles J54_23.KeyDown
 
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             Dim strCEconn As String
             Dim cm As SqlCeCommand
             Dim dr As SqlCeDataReader
@@ -167,7 +167,7 @@ Public Class KMJ702
                 End If
             Catch ex As Exception
                 cn.Close()
-                MsgBox(ex.Message.ToString)
+                MsgBox(ex.Message)
             End Try
         End If
 
@@ -265,7 +265,7 @@ Public Class KMJ702
     End Sub
 
     Private Sub J54_52_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles J54_52.KeyDown
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             UpdateJ54()
         End If
     End Sub
@@ -290,7 +290,7 @@ Public Class KMJ702
         ' Widths are fractions of a 240-pixel-wide screen: 86, 27, 27, 34, 34 and 10 pixels there,
         ' doubled on a 480-pixel screen. Zero-width columns stay in the grid so their values can
         ' still be read by index.
-        tc2.Width = CInt(Screen.PrimaryScreen.Bounds.Width * 0.35833333333333334)
+        tc2.Width = CInt(Screen.PrimaryScreen.Bounds.Width * (86 / 240))
 
         tc3.Format = ""
         tc3.FormatInfo = Nothing
@@ -312,7 +312,7 @@ Public Class KMJ702
         tc5.FormatInfo = Nothing
         tc5.HeaderText = "裝箱"
         tc5.MappingName = "J54_08"
-        tc5.Width = CInt(Screen.PrimaryScreen.Bounds.Width * 0.1125)
+        tc5.Width = CInt(Screen.PrimaryScreen.Bounds.Width * (27 / 240))
 
         tc1.Format = ""
         tc1.FormatInfo = Nothing
@@ -323,7 +323,7 @@ Public Class KMJ702
         tc10.FormatInfo = Nothing
         tc10.HeaderText = "單位"
         tc10.MappingName = "J54_07A"
-        tc10.Width = CInt(Screen.PrimaryScreen.Bounds.Width * 0.1125)
+        tc10.Width = CInt(Screen.PrimaryScreen.Bounds.Width * (27 / 240))
         tc6.Format = ""
         tc6.FormatInfo = Nothing
         tc6.HeaderText = ""
@@ -333,17 +333,17 @@ Public Class KMJ702
         tc7.FormatInfo = Nothing
         tc7.HeaderText = "訂單"
         tc7.MappingName = "J54_51"
-        tc7.Width = CInt(Screen.PrimaryScreen.Bounds.Width * 0.14166666666666666)
+        tc7.Width = CInt(Screen.PrimaryScreen.Bounds.Width * (34 / 240))
         tc8.Format = ""
         tc8.FormatInfo = Nothing
         tc8.HeaderText = "點貨"
         tc8.MappingName = "J54_52"
-        tc8.Width = CInt(Screen.PrimaryScreen.Bounds.Width * 0.14166666666666666)
+        tc8.Width = CInt(Screen.PrimaryScreen.Bounds.Width * (34 / 240))
         tc9.Format = ""
         tc9.FormatInfo = Nothing
         tc9.HeaderText = ""
         tc9.MappingName = "state"
-        tc9.Width = CInt(Screen.PrimaryScreen.Bounds.Width * 0.041666666666666664)
+        tc9.Width = CInt(Screen.PrimaryScreen.Bounds.Width * (10 / 240))
         ' This Add order fixes the column positions read by Grid1.Item in SetGridCurrentCell,
         ' Grid1_Click and Grid1_CurrentCellChanged.
         ts.GridColumnStyles.Add(tc2)
@@ -387,7 +387,6 @@ Public Class KMJ702
             ' When I04 gives a positive I04_69, counts below it are rejected. An empty result
             ' means no lower limit.
             safetyQTY = DataModule.String_Return("select I04_69 from I04 where I04_01='" & J54_05.Text.Trim.Replace("'", "''") & "'")
-            chkValue1 = 0
             If safetyQTY = "" Then
                 chkValue1 = 0
             Else
@@ -465,7 +464,6 @@ Public Class KMJ702
 
         Dim i As Integer
         Dim drr As DataRow
-        i = 0
         Dim restQTY As Double = CDec(J54_52.Text.Trim)
         Dim itotalQTY As Double = CDec(J54_52.Text.Trim)
         ' With adding chosen, 3 already counted plus 2 entered gives a total of 5 to spread.
@@ -559,7 +557,6 @@ Public Class KMJ702
         da.SelectCommand.Parameters.Add("@J53_01A", SqlDbType.NVarChar).Value = J53_01A.Trim
         da.Fill(ds, "J53")
         cn.Close()
-        irow = 0
         For irow = 0 To ds.Tables("J53").Rows.Count - 1
             drr = ds.Tables("J53").Rows(irow)
             ' ListBox2 shows the last two characters of each J53_01 under the same J53_01A. Items
@@ -778,7 +775,7 @@ Public Class KMJ702
                         ProgressBar1.Visible = False
                         ProgressBar1.Maximum = 100
                         ProgressBar1.Value = 1
-                        DataModule.drabeZo_log("點貨資料上傳失敗:" & ex.Message.ToString, 0)
+                        DataModule.drabeZo_log("點貨資料上傳失敗:" & ex.Message, 0)
                         DataModule.drabeZo_log("***點貨上傳作業結束***", 2)
                         Try
                             tran.Rollback()
@@ -882,7 +879,7 @@ Public Class KMJ702
                     confirmDelete.Dispose()
                 End If
             Else
-                MsgBox(ex.Message.ToString)
+                MsgBox(ex.Message)
             End If
             DataModule.drabeZo_log("點貨資料上傳失敗，" & Trim(UL_msg) & "!!", 0)
             DataModule.drabeZo_log("***點貨上傳作業結束***", 2)

@@ -125,13 +125,13 @@ Public Class KMJ703
         cs1.MappingName = "J53_01"
         ' Widths scale with screen width. At 240 px this gives 100 and 130 here, and 130, 40, 40,
         ' 10 for Grid2.
-        cs1.Width = 0.4166666666666667 * Screen.PrimaryScreen.Bounds.Width
+        cs1.Width = 100 / 240 * Screen.PrimaryScreen.Bounds.Width
 
         cs2.Format = ""
         cs2.FormatInfo = Nothing
         cs2.HeaderText = "客戶名稱"
         cs2.MappingName = "J53_21"
-        cs2.Width = 0.5416666666666666 * Screen.PrimaryScreen.Bounds.Width
+        cs2.Width = 130 / 240 * Screen.PrimaryScreen.Bounds.Width
 
 
         ' 設定table style、將欄位style加入至table style、設定table style
@@ -155,13 +155,13 @@ Public Class KMJ703
         cs3.HeaderText = ""
         ' This must match the "state" alias in the RefreshGrid query, or the column stays blank.
         cs3.MappingName = "state"
-        cs3.Width = 0.041666666666666664 * Screen.PrimaryScreen.Bounds.Width
+        cs3.Width = 10 / 240 * Screen.PrimaryScreen.Bounds.Width
 
         cs4.Format = ""
         cs4.FormatInfo = Nothing
         cs4.HeaderText = "品名"
         cs4.MappingName = "J54_21"
-        cs4.Width = 0.5416666666666666 * Screen.PrimaryScreen.Bounds.Width
+        cs4.Width = 130 / 240 * Screen.PrimaryScreen.Bounds.Width
 
 
         cs5.Format = ""
@@ -173,12 +173,12 @@ Public Class KMJ703
         cs6.FormatInfo = Nothing
         cs6.HeaderText = "訂單數"
         cs6.MappingName = "J54_51"
-        cs6.Width = 0.16666666666666666 * Screen.PrimaryScreen.Bounds.Width
+        cs6.Width = 40 / 240 * Screen.PrimaryScreen.Bounds.Width
         cs7.Format = ""
         cs7.FormatInfo = Nothing
         cs7.HeaderText = "點貨數"
         cs7.MappingName = "J54_52"
-        cs7.Width = 0.16666666666666666 * Screen.PrimaryScreen.Bounds.Width
+        cs7.Width = 40 / 240 * Screen.PrimaryScreen.Bounds.Width
 
         ' 設定table style、將欄位style加入至table style、設定table style
         ts2 = New DataGridTableStyle

@@ -235,8 +235,6 @@ Partial Public Class KMJ704
 
     Private Sub btnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDel.Click
         Try
-            Dim i As Integer
-            i = Me.ListBox1.SelectedIndex
             Dim I2 As Integer = 0
             Dim atEnd As Boolean = True
             If ListBox2.Items.Count = 0 Then
@@ -264,8 +262,6 @@ Partial Public Class KMJ704
 
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
         Try
-            Dim i As Integer
-            i = Me.ListBox2.SelectedIndex
             Dim I2 As Integer = 0
             Dim atEnd As Boolean = True
             If ListBox1.Items.Count = 0 Then

@@ -129,14 +129,9 @@ Partial Public Class bluetooth
             Dim szListTitleFormat As String = String.Empty
             ' The template is read and sent with the same Encoding.Default, so the printer gets
             ' the template text in the device's default code page.
-            Dim reader As New StreamReader(PrintFile, Encoding.Default)
-            Try
+            Using reader As New StreamReader(PrintFile, Encoding.Default)
                 szListTitleFormat = reader.ReadToEnd()
-            Finally
-                If (reader IsNot Nothing) Then
-                    CType(reader, IDisposable).Dispose()
-                End If
-            End Try
+            End Using
             Dim dwErr As UInt32 = 0
 
             szListTitleFormat = szListTitleFormat.Replace("{J53_01A}", "揀貨單號：" + J53_01A.Text.Trim())
@@ -306,9 +301,9 @@ Partial Public Class bluetooth
     End Sub
 
     Private Sub bsp_changed(ByVal sender As Object, ByVal args As ChangeEventArgs) Handles bsp.Changed
-        ' Only the value 1 shows "on". As in the constructor, Discoverable (2) is displayed as
+        ' Only Connectable shows "on". As in the constructor, Discoverable is displayed as
         ' "off".
-        If args.NewValue = 1 Then
+        If args.NewValue = RadioMode.Connectable Then
             btnBlue.Text = "關閉"
             blueState.Text = "on"
         Else

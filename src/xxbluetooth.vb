@@ -11,13 +11,11 @@ Public Class xxbluetooth
     End Sub
 
     ''' <summary>
-    ''' bsp_Changed relies on a NewValue of 1 meaning the radio is on; any other value is shown as
-    ''' off.
+    ''' bsp_Changed shows the radio as on only when NewValue is RadioMode.Connectable; any other
+    ''' value is shown as off.
     ''' </summary>
     Friend WithEvents bsp As New Microsoft.WindowsMobile.Status.SystemState( _
    CType(146, Microsoft.WindowsMobile.Status.SystemProperty))
-
-    Public Delegate Function MyFunc(Of TResult)() As TResult
 
     ''' <summary>
     ''' These values go straight to BthSetMode, so they must stay 0, 1 and 2.
@@ -44,7 +42,7 @@ Public Class xxbluetooth
     End Sub
 
     Private Sub bsp_Changed(ByVal sender As Object, ByVal args As Microsoft.WindowsMobile.Status.ChangeEventArgs) Handles bsp.Changed
-        If args.NewValue = 1 Then
+        If args.NewValue = RadioMode.Connectable Then
             Button1.Text = "關"
         Else
             Button1.Text = "開"
@@ -118,11 +116,11 @@ Public Class xxbluetooth
             m_cli.BeginConnect(bh, serviceGuid, ac, Nothing)
 
         Catch ex As Net.Sockets.SocketException
-            MsgBox(ex.Message.ToString.Trim)
+            MsgBox(ex.Message.Trim)
             Return
 
         Catch ex As Exception
-            MsgBox(ex.Message.ToString.Trim)
+            MsgBox(ex.Message.Trim)
             Return
 
         End Try
@@ -155,7 +153,7 @@ Public Class xxbluetooth
             MsgBox("Connect cancelled.")
             Return
         Catch ex As Net.Sockets.SocketException
-            MsgBox(ex.Message.ToString.Trim)
+            MsgBox(ex.Message.Trim)
             Return
         End Try
         DoneConnect()
@@ -185,7 +183,7 @@ Public Class xxbluetooth
                 ' StreamWriter buffers, so without Flush nothing reaches the link.
                 m_wtr.Flush()
             Catch ex As IO.IOException
-                MsgBox(ex.Message.ToString.Trim)
+                MsgBox(ex.Message.Trim)
             End Try
         End If
         info.Items.Add("Data Sended")
@@ -339,7 +337,7 @@ Public Class xxbluetooth
             m_serverStrm = m_serverCli.GetStream
             m_serverWtr = New IO.StreamWriter(m_serverStrm, m_serverEncoding)
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
             Return
         End Try
         labelState.Text = "Connected"
