@@ -4,7 +4,7 @@ Public Class KMJ702
 
     Private Sub KMJ702_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim JDataRows As Integer
-        Dim strCEconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=YOUR_PASSWORD "
+        Dim strCEconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> "
         Dim cn = New SqlCeConnection(strCEconn)
         Dim cm As SqlCeCommand
 
@@ -54,7 +54,7 @@ Public Class KMJ702
             ' Runs first with the typed text, so the grid already lists this pick list's rows when
             ' the lookup succeeds.
             RefreshGrid()
-            strCEconn = "Data Source =\program files\drabezo\cmartmb.sdf; Password=YOUR_PASSWORD "
+            strCEconn = "Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> "
             Dim cn = New SqlCeConnection(strCEconn)
             Try
                 cm = New SqlCeCommand("select J53_03,J53_06,J53_21,J53_22,J53_23,J53_24,J53_25 from J53 where J53_01=@J53_01 ", cn)
@@ -121,7 +121,7 @@ Public Class KMJ702
             Dim cm As SqlCeCommand
             Dim dr As SqlCeDataReader
 
-            strCEconn = "Data Source =\program files\drabezo\cmartmb.sdf; Password=YOUR_PASSWORD "
+            strCEconn = "Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> "
             Dim cn = New SqlCeConnection(strCEconn)
             Try
                 ' Sums per item and unit across the pick list's rows. When a barcode matches
@@ -173,7 +173,7 @@ Public Class KMJ702
 
     End Sub
     Private Sub RefreshGrid()
-        Dim strCEconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=YOUR_PASSWORD "
+        Dim strCEconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> "
         ' state is '*' when a group's summed J54_51 and J54_52 differ. UpdateJ54 patches these
         ' columns by position, so their order here matters.
         Dim sqlstr As String = "select J54_21,J54_22,J54_23,J54_05,J54_07,J54_07A,(case J54_08 when 'Y' then 'V' else '' end) J54_08,(case when sum(J54_51)<>sum(J54_52) then '*' else '' end) state,convert(dec(9,1),sum(J54_51)) J54_51,convert(dec(9,1),sum(J54_52)) J54_52 from J54 where J54_01A=@J54_01A group by J54_21,J54_22,J54_23,J54_05,J54_08,J54_07,J54_07A order by J54_05,J54_21,J54_07 desc  "
@@ -440,7 +440,7 @@ Public Class KMJ702
         DataModule.DataChang("update J53 set J53_08=@key1,J53_09=getdate() where J53_00='1' and J53_01A=@key2 ", Form1.UserID2.Text.Trim, J53_01.Text.Trim, "")
 
         '更新J54
-        Dim strCEconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=YOUR_PASSWORD "
+        Dim strCEconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> "
         Dim cn = New SqlCeConnection(strCEconn)
         Dim da As SqlCeDataAdapter
         Dim sqlstr As String
@@ -543,7 +543,7 @@ Public Class KMJ702
     End Sub
     Private Sub GetJ54_01(ByVal J53_01A As String)
         '抓取此揀貨單輸入項目
-        Dim strCEconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=YOUR_PASSWORD "
+        Dim strCEconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> "
         Dim cn = New SqlCeConnection(strCEconn)
         Dim da As SqlCeDataAdapter
         Dim sqlstr As String
@@ -575,7 +575,7 @@ Public Class KMJ702
         Dim i As Integer
 
         '重新讀取J53，避免未上傳前，有新增揀貨單
-        CEConnectString = "Data Source =\program files\drabezo\cmartmb.sdf; Password=YOUR_PASSWORD "
+        CEConnectString = "Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> "
         Dim CECN = New SqlCeConnection(CEConnectString)
         Dim ds As New DataSet
         Dim da As SqlCeDataAdapter
@@ -628,7 +628,7 @@ Public Class KMJ702
         Me.ProgressBar1.Visible = True
         ProgressBar1.Maximum = 100
         ProgressBar1.Value = 0
-        CEConnectString = "Data Source =\program files\drabezo\cmartmb.sdf; Password=YOUR_PASSWORD "
+        CEConnectString = "Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> "
         CECN = New SqlCeConnection(CEConnectString)
         ds = New DataSet
         WhereStr = ""
@@ -895,7 +895,7 @@ Public Class KMJ702
     End Sub
 
     Private Function StringReturnCe(ByVal sqlstr As String, ByVal ParamArray values() As String) As String
-        Dim cn = New SqlCeConnection("Data Source =\program files\drabezo\cmartmb.sdf; Password=YOUR_PASSWORD ")
+        Dim cn = New SqlCeConnection("Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> ")
         Dim cm As New SqlCeCommand(sqlstr, cn)
         Dim k As Integer
         For k = 0 To values.Length - 1

@@ -5,7 +5,7 @@ Public Class KMJ703
     End Sub
 
     Private Sub KMJ703_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim strconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=YOUR_DB_PASSWORD "
+        Dim strconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> "
         Dim Conn As New SqlServerCe.SqlCeConnection(strconn)
         Conn.Open()
         Dim Cmd As New SqlServerCe.SqlCeCommand("", Conn)
@@ -57,7 +57,7 @@ Public Class KMJ703
     End Sub
     Private Sub RefreshGrid()
 
-        Dim strconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=YOUR_DB_PASSWORD "
+        Dim strconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> "
         Dim Conn As New SqlServerCe.SqlCeConnection(strconn)
         Dim Ds As New DataSet
         Dim strSql As String
@@ -216,7 +216,7 @@ Public Class KMJ703
         DataModule.DataChang("update J53 set J53_08=@key1,J53_09=getdate() where J53_00='1' and J53_01=@key2 " _
                   , Form1.UserID.Text.Trim, J53_01.Text.Trim, "")
 
-        Dim strconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=YOUR_DB_PASSWORD "
+        Dim strconn As String = "Data Source =\program files\drabezo\cmartmb.sdf; Password=<password> "
         Dim Conn As New SqlServerCe.SqlCeConnection(strconn)
         Dim Ds As New DataSet
         Dim strSql As String
