@@ -93,28 +93,38 @@ Partial Public Class bluetooth
     Private Sub button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Try
             drabeZo_log("***標籤列印作業開始***", 1)
-            Me.Button1.Enabled = InlineAssignHelper(Button2.Enabled, InlineAssignHelper(txtCount.Enabled, False))
+            txtCount.Enabled = False
+            Button2.Enabled = False
+            Me.Button1.Enabled = False
 
             If address.Text.Trim = String.Empty Then
                 MessageBox.Show("請輸入MAC Address", "列印標籤", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
-                Me.Button1.Enabled = InlineAssignHelper(Button2.Enabled, InlineAssignHelper(txtCount.Enabled, True))
+                txtCount.Enabled = True
+                Button2.Enabled = True
+                Me.Button1.Enabled = True
                 Return
             End If
             ' Only the length is checked, so the MAC address must be 12 characters with no
             ' separators.
             If address.Text.Length <> 12 Then
                 MessageBox.Show("格式錯誤", "列印標籤", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
-                Me.Button1.Enabled = InlineAssignHelper(Button2.Enabled, InlineAssignHelper(txtCount.Enabled, True))
+                txtCount.Enabled = True
+                Button2.Enabled = True
+                Me.Button1.Enabled = True
                 Return
             End If
             If txtCount.Text.Trim = String.Empty Then
                 MessageBox.Show("請輸入列印張數", "列印標籤", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
-                Me.Button1.Enabled = InlineAssignHelper(Button2.Enabled, InlineAssignHelper(txtCount.Enabled, True))
+                txtCount.Enabled = True
+                Button2.Enabled = True
+                Me.Button1.Enabled = True
                 Return
             End If
             If Integer.Parse(txtCount.Text) = 0 Then
                 MessageBox.Show("列印張數不可為零", "列印標籤", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
-                Me.Button1.Enabled = InlineAssignHelper(Button2.Enabled, InlineAssignHelper(txtCount.Enabled, True))
+                txtCount.Enabled = True
+                Button2.Enabled = True
+                Me.Button1.Enabled = True
                 Return
             End If
             ' A Return inside Try still runs Finally, which closes any handles and re-enables the
@@ -231,7 +241,9 @@ Partial Public Class bluetooth
                 uniUnloadBTPort(hBt)
                 hBt = IntPtr.Zero
             End If
-            Me.Button1.Enabled = InlineAssignHelper(Button2.Enabled, InlineAssignHelper(txtCount.Enabled, True))
+            txtCount.Enabled = True
+            Button2.Enabled = True
+            Me.Button1.Enabled = True
         End Try
 
         drabeZo_log("***標籤列印作業結束***", 2)
@@ -274,14 +286,6 @@ Partial Public Class bluetooth
     Private Sub textBox2_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         e.Handled = Not (Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar))
     End Sub
-
-    ''' <summary>
-    ''' This lets one statement assign the same Enabled value to txtCount, Button2 and Button1.
-    ''' </summary>
-    Private Shared Function InlineAssignHelper(Of T)(ByRef target As T, ByVal value As T) As T
-        target = value
-        Return value
-    End Function
 
     Private Sub PictureBox1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox1.Paint
         DrawLabelOnPictureBox(PictureBox1, e.Graphics)
