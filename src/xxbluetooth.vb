@@ -58,14 +58,12 @@ Public Class xxbluetooth
     Dim m_disconnecting As Boolean
 
     Public Function GetServerSelectedService() As Guid
-        Dim guidr As Guid
         ' This is the well-known Serial Port Profile UUID. Client and server both use it, so the
         ' remote device must offer or connect to that service. The literal always parses, so the
         ' Empty result only covers a parse failure.
         Dim str As String = "{00001101-0000-1000-8000-00805F9B34FB}"
         Try
-            guidr = New Guid(str)
-            Return guidr
+            Return New Guid(str)
         Catch ex As OverflowException
         Catch ex As FormatException
         End Try
