@@ -99,32 +99,20 @@ Partial Public Class bluetooth
 
             If address.Text.Trim = String.Empty Then
                 MessageBox.Show("請輸入MAC Address", "列印標籤", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
-                txtCount.Enabled = True
-                Button2.Enabled = True
-                Me.Button1.Enabled = True
                 Return
             End If
             ' Only the length is checked, so the MAC address must be 12 characters with no
             ' separators.
             If address.Text.Length <> 12 Then
                 MessageBox.Show("格式錯誤", "列印標籤", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
-                txtCount.Enabled = True
-                Button2.Enabled = True
-                Me.Button1.Enabled = True
                 Return
             End If
             If txtCount.Text.Trim = String.Empty Then
                 MessageBox.Show("請輸入列印張數", "列印標籤", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
-                txtCount.Enabled = True
-                Button2.Enabled = True
-                Me.Button1.Enabled = True
                 Return
             End If
             If Integer.Parse(txtCount.Text) = 0 Then
                 MessageBox.Show("列印張數不可為零", "列印標籤", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
-                txtCount.Enabled = True
-                Button2.Enabled = True
-                Me.Button1.Enabled = True
                 Return
             End If
             ' A Return inside Try still runs Finally, which closes any handles and re-enables the
